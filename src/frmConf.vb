@@ -124,6 +124,9 @@ Public Class frmConf
             ListBox1.Items.Clear()
             ListBox2.Items.Clear()
             For idx = 0 To UBound(Tmp)
+                ' Mono joins each entry to the folder with "/", after the folder's own trailing "\"
+                ' if it has one; the "\" form alone keeps the names and Up right.
+                Tmp(idx) = Replace(Replace(Tmp(idx), "\/", "\"), "/", "\")
                 Dim s As String() = Split(Tmp(idx), "\")
                 ListBox1.Items.Add(s(UBound(s)))
                 ListBox2.Items.Add(Tmp(idx))
@@ -137,6 +140,7 @@ Public Class frmConf
                 ListBox1.Items.Clear()
                 ListBox2.Items.Clear()
                 For idx = 0 To UBound(Tmp)
+                    Tmp(idx) = Replace(Replace(Tmp(idx), "\/", "\"), "/", "\")
                     Dim s As String() = Split(Tmp(idx), "\")
                     ListBox1.Items.Add(s(UBound(s)))
                     ListBox2.Items.Add(Tmp(idx))
@@ -150,10 +154,11 @@ Public Class frmConf
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
         Dim Tmp As String
         Tmp = InputBox(MSG(29))
-        System.IO.Directory.CreateDirectory(lblFilePath.Text & "\" & Tmp)
+        ' The root "\" already ends with the separator.
+        System.IO.Directory.CreateDirectory(lblFilePath.Text.TrimEnd("\"c) & "\" & Tmp)
         ' Both lists get the new entry so their indexes stay aligned.
         ListBox1.Items.Add(Tmp)
-        ListBox2.Items.Add(lblFilePath.Text & "\" & Tmp)
+        ListBox2.Items.Add(lblFilePath.Text.TrimEnd("\"c) & "\" & Tmp)
     End Sub
 
     Private Sub btnFree_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFree.Click

@@ -877,6 +877,7 @@ Public Class frmMain
         tmpStr = ""
         FilePath = ""
         FreeKbn = False
+        dlkbn = MenuCkDl.Checked
 
         ' An empty ini is created first so that the read below always has a file to open.
         If File.Exists(IniPath) = False Then
