@@ -18,8 +18,9 @@ Public NotInheritable Class Host
         probe.Start()
         Url = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port & "/"
         probe.Stop()
-        For Each source As String In Directory.GetFiles(Path.Combine(App.AppDir, "host"), "*", SearchOption.AllDirectories)
-            Dim target As String = Dir & source.Substring(Path.Combine(App.AppDir, "host").Length)
+        Dim stubs As String = Path.Combine(App.AppDir, "host")
+        For Each source As String In Directory.GetFiles(stubs, "*", SearchOption.AllDirectories)
+            Dim target As String = Dir & source.Substring(stubs.Length)
             Directory.CreateDirectory(Path.GetDirectoryName(target))
             File.WriteAllText(target, File.ReadAllText(source).Replace("http://127.0.0.1:8000/", Url))
         Next
