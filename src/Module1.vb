@@ -55,9 +55,8 @@ Module Module1
         Try
             Dim req As HttpWebRequest = WebRequest.Create(URL)
             Try
-                Dim res As HttpWebResponse = req.GetResponse()
-                Dim st As Stream = res.GetResponseStream()
-                Dim fs As System.IO.FileStream = _
+                Using res As HttpWebResponse = req.GetResponse(), st As Stream = res.GetResponseStream(), _
+                 fs As System.IO.FileStream = _
                     New System.IO.FileStream(fileName, _
                         System.IO.FileMode.Create, _
                         System.IO.FileAccess.Write)
@@ -72,6 +71,7 @@ Module Module1
                 Loop
                 fs.Close()
                 st.Close()
+                End Using
             Catch ex As Exception
                 MessageBox.Show(ex.Message, AppTitle)
             End Try
@@ -87,7 +87,7 @@ Module Module1
         Dim staus As Boolean
 
         Try
-            Dim sr As StreamReader = New StreamReader(fileName, System.Text.Encoding.GetEncoding("UTF-8"))
+            Using sr As StreamReader = New StreamReader(fileName, System.Text.Encoding.GetEncoding("UTF-8"))
             While sr.Peek() > -1
                 result = sr.ReadLine()
                 If InStr(LCase(result), "<channel>") Then
@@ -108,6 +108,7 @@ Module Module1
                 End If
             End While
             sr.Close()
+            End Using
         Catch e As Exception
             channelTitle = "RSS Read Error"
         End Try

@@ -31,9 +31,9 @@ Public Class frmAddCh
     Private Sub menuPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuPaste.Click
         Dim clipdata As IDataObject = Clipboard.GetDataObject
         Dim fmt As String = DataFormats.Text
-        ' Paste only when the clipboard holds text. It replaces the whole URL rather than
-        ' inserting at the cursor.
-        If clipdata.GetDataPresent(fmt) Then
+        ' Paste only when the clipboard holds text; an empty clipboard gives no data object. It
+        ' replaces the whole URL rather than inserting at the cursor.
+        If Not clipdata Is Nothing AndAlso clipdata.GetDataPresent(fmt) Then
             txtFeedUrl.Text = CType(clipdata.GetData(fmt), String)
         End If
     End Sub

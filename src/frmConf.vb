@@ -146,7 +146,7 @@ Public Class frmConf
                     ListBox2.Items.Add(Tmp(idx))
                 Next
             Catch ex2 As Exception
-                MessageBox.Show(ex.Message, AppTitle)
+                MessageBox.Show(ex2.Message, AppTitle)
             End Try
         End Try
     End Sub
@@ -154,8 +154,15 @@ Public Class frmConf
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
         Dim Tmp As String
         Tmp = InputBox(MSG(29))
-        ' The root "\" already ends with the separator.
-        System.IO.Directory.CreateDirectory(lblFilePath.Text.TrimEnd("\"c) & "\" & Tmp)
+        ' Cancel gives an empty name, and nothing is made.
+        If Tmp = "" Then Exit Sub
+        Try
+            ' The root "\" already ends with the separator.
+            System.IO.Directory.CreateDirectory(lblFilePath.Text.TrimEnd("\"c) & "\" & Tmp)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, AppTitle)
+            Exit Sub
+        End Try
         ' Both lists get the new entry so their indexes stay aligned.
         ListBox1.Items.Add(Tmp)
         ListBox2.Items.Add(lblFilePath.Text.TrimEnd("\"c) & "\" & Tmp)

@@ -169,14 +169,14 @@ Public Class frmMain
         Dim IsOK As Integer
         Dim IsMulti As Boolean
         Dim FileName As String
-        ' ST is indexed as (item number 1..100, 0 = title / 1 = enclosure URL, enclosure slot
+        ' ST is indexed as (item number from 1, 0 = title / 1 = enclosure URL, enclosure slot
         ' 0..100); item 0 is never filled because IsOK is incremented before any data is stored.
         Dim ST(100, 2, 100) As String
 
         'XML読み込み・解析
         FileName = FilePath & SetZero(CHANNEL) & ".xml"
         Try
-            Dim sr As New StreamReader(FileName, System.Text.Encoding.GetEncoding("UTF-8"))
+            Using sr As New StreamReader(FileName, System.Text.Encoding.GetEncoding("UTF-8"))
             Dim strsrc As String
             Dim StrBuf() As String
             Dim StrBuf2 As String
@@ -188,6 +188,13 @@ Public Class frmMain
                 If InStr(LCase(strsrc), "<item>") Then
                     IsOK = IsOK + 1
                     loop1 = 0
+                    ' A feed with more items than ST holds gets a larger copy; only the first
+                    ' bound grows, so every element keeps its place.
+                    If IsOK > ST.GetUpperBound(0) Then
+                        Dim Grown(IsOK * 2, 2, 100) As String
+                        Array.Copy(ST, Grown, ST.Length)
+                        ST = Grown
+                    End If
                     ' When MenuCkDl is checked and the order is ascending, reading stops at the
                     ' second <item>, so only the first item in the file is collected.
                     If MenuCkDl.Checked = True And IsOK > 1 And AscSort = True Then Exit Do
@@ -214,9 +221,10 @@ Public Class frmMain
                         For loop3 = 0 To StrBuf.GetUpperBound(0)
                             If InStr(LCase(StrBuf(loop3)), "http") Then
                                 StrBuf2 = Replace(StrBuf(loop3), Chr(34), "")
-                                ' Quotes are removed and only the text from "http:" on is kept, so
-                                ' an attribute prefix such as url= is dropped.
-                                StrBuf2 = StrBuf2.Substring(InStr(StrBuf2, "http:") - 1, StrBuf2.Length - InStr(StrBuf2, "http:") + 1)
+                                ' Quotes are removed and only the text from "http" on (http: or
+                                ' https:, in any case) is kept, so an attribute prefix such as url= is
+                                ' dropped.
+                                StrBuf2 = StrBuf2.Substring(InStr(LCase(StrBuf2), "http") - 1, StrBuf2.Length - InStr(LCase(StrBuf2), "http") + 1)
                                 ST(IsOK, 1, loop1) = StrBuf2
                                 loop1 = loop1 + 1
                             End If
@@ -225,6 +233,7 @@ Public Class frmMain
                 End If
             Loop
             sr.Close()
+            End Using
         Catch ex As System.Exception
         End Try
 
@@ -291,7 +300,7 @@ Public Class frmMain
         Try
             'HTTPリクエスト
             Dim req As HttpWebRequest = HttpWebRequest.Create(Replace(DlURL, "amp;", ""))
-            Dim res As HttpWebResponse = req.GetResponse()
+            Using res As HttpWebResponse = req.GetResponse()
             '実際に使われているURL(リダイレクト後)を取り出す
             DlTmp = res.ResponseUri.ToString()
             Dim UrlReq() As String = Split(DlTmp, "/")
@@ -320,14 +329,15 @@ Public Class frmMain
             Else
                 lblComment.Text = MSG(32) & UrlReq(UrlReq.GetUpperBound(0))
                 ProgressBar1.Value = 0
-                ProgressBar1.Maximum = CType(res.ContentLength, Integer)
+                ' A response without a length (-1, as a chunked one) gives the bar a maximum of 0.
+                ProgressBar1.Maximum = CType(Math.Max(res.ContentLength, 0), Integer)
                 Application.DoEvents()
 
                 ' In sync mode a new download is written straight to .tmp, so FixItems keeps it
                 ' too.
                 If tmpKbn = True Then DlFile = DlFile & ".tmp"
 
-                Dim fstream As New FileStream(DlFile, IO.FileMode.Create, IO.FileAccess.Write)
+                Using fstream As New FileStream(DlFile, IO.FileMode.Create, IO.FileAccess.Write)
                 ' The buffer holds StreamBuffer + 1 bytes, because a VB array bound is the upper
                 ' index; the value comes from the SBUF line in the ini.
                 Dim bytes(StreamBuffer) As Byte
@@ -336,10 +346,11 @@ Public Class frmMain
                     bytesread = resStream.Read(bytes, 0, bytes.Length)
                     If bytesread = 0 Then Exit Do
 
-                    ProgressBar1.Value = ProgressBar1.Value + bytesread
+                    ProgressBar1.Value = Math.Min(ProgressBar1.Value + bytesread, ProgressBar1.Maximum)
                     fstream.Write(bytes, 0, bytesread)
                 Loop
                 fstream.Close()
+                End Using
                 resStream.Close()
             End If
 
@@ -371,9 +382,8 @@ Public Class frmMain
                     MessageBox.Show(ex.Message, AppTitle)
                 End Try
 
-                ' The rebuild holds at most 1001 entries and keeps every index unchanged, so
-                ' listItemName still lines up.
-                Dim tmpStr(1000) As String
+                ' The rebuild keeps every index unchanged, so listItemName still lines up.
+                Dim tmpStr(listItem.Items.Count) As String
                 For loop4 = 0 To listItem.Items.Count - 1
                     If listItem.Items.Item(loop4) = DlItem Then
                         tmpStr(loop4) = ChTmp(0) & ":" & DlTmp
@@ -387,8 +397,15 @@ Public Class frmMain
                     listItem.Items.Add(tmpStr(loop4))
                 Next
             End If
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message, AppTitle)
+            ' In sync mode a file that is already here is kept, as above, when its request fails.
+            DlFile = FilePath & Split(DlItem, ":")(0) & "\" & DlURL.Substring(InStrRev(DlURL, "/"))
+            If tmpKbn = True And File.Exists(DlFile) And IsInFolder(FilePath & Split(DlItem, ":")(0), DlFile) Then
+                If File.Exists(DlFile & ".tmp") = True Then File.Delete(DlFile & ".tmp")
+                File.Move(DlFile, DlFile & ".tmp")
+            End If
         End Try
     End Sub
 
@@ -447,12 +464,13 @@ Public Class frmMain
             If tmpInteger < 0 Then
                 If listFeedName.Items.Count <= 0 Then Exit Sub
                 listFeedName.SelectedIndex = 0
+                tmpInteger = 0
             End If
 
             listItemName.Items.Clear()
             listItem.Items.Clear()
 
-            Call GetItems(tmpInteger + 1, GetItemSortType(tmpInteger + 1))
+            Call GetItems(tmpInteger + 1, GetItemSortType(listFeed.Items.Item(tmpInteger)))
         Else
             listFeedName.Items.Clear()
             Call GetItemList()
@@ -478,7 +496,7 @@ Public Class frmMain
             listItem.Items.Clear()
             listItemName.Items.Clear()
 
-            Call GetItems(tmpInteger + 1, GetItemSortType(tmpInteger + 1))
+            Call GetItems(tmpInteger + 1, GetItemSortType(listFeed.Items.Item(tmpInteger)))
 
             If listItemName.Items.Count > 0 Then
                 listItemName.SelectedIndex = 0
@@ -610,7 +628,8 @@ Public Class frmMain
                 For access = No + 1 To listFeed.Items.Count + 1
                     SrcPath = FilePath & SetZero(access) & ".xml"
                     ToPath = FilePath & SetZero(access - 1) & ".xml"
-                    File.Move(SrcPath, ToPath)
+                    ' A channel added without a check has no .xml to move.
+                    If File.Exists(SrcPath) Then File.Move(SrcPath, ToPath)
 
                     Try
                         Directory.Move(FilePath & SetZero(access), FilePath & SetZero(access - 1))

@@ -100,12 +100,12 @@ Public NotInheritable Class App
         Return CStr(text)
     End Function
 
-    ' Types into an InputBox and presses OK; returns its prompt.
-    Public Function Input(typed As String) As String
+    ' Types into an InputBox and presses OK (or another button); returns its prompt.
+    Public Function Input(typed As String, Optional button As String = "OK") As String
         Dim box As Form = WaitFor(Of Form)(Function(f) f.Visible AndAlso f.Controls.OfType(Of TextBox)().Any() AndAlso f.GetType().Assembly IsNot GetType(frmMain).Assembly)
         box.Invoke(New Action(Sub() box.Controls.OfType(Of TextBox)().First().Text = typed))
         Dim prompt As String = box.Invoke(New Func(Of String)(Function() box.Controls.OfType(Of Label)().First().Text))
-        Press(box, "OK")
+        Press(box, button)
         Return prompt
     End Function
 

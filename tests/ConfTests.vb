@@ -29,6 +29,9 @@ Public Class ConfTests
             Assert.Equal("新しいフォルダの名前を入力してください。", app.Input("new"))
             Assert.True(Directory.Exists(Path.Combine(app.Data, "a", "new")))
             Assert.Equal(data & "\a|deep,new", Shown(app, conf))
+            app.Click(conf.btnNew)
+            app.Input("", "Cancel")
+            Assert.Equal(data & "\a|deep,new", Shown(app, conf))
             app.Wait(app.Click(conf.btnUp))
 
             app.Click(conf.btnSBUF)

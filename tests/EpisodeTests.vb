@@ -34,6 +34,14 @@ Public Class EpisodeTests
             app.Answer()
             app.Wait(clicked)
             Assert.Equal(New String() {"ep1.mp3=stand-in audio: ch1/ep1" & vbLf}, Files(app, "01"))
+
+            ' An episode that is here is kept when its request fails.
+            File.Delete(Path.Combine(host.Dir, "ch1", "ep1.mp3"))
+            clicked = app.Click(app.Main.btnUpdate)
+            app.Answer()
+            Assert.Contains("404", app.Answer())
+            app.Wait(clicked)
+            Assert.Equal(New String() {"ep1.mp3=stand-in audio: ch1/ep1" & vbLf}, Files(app, "01"))
         End Using
     End Sub
 
@@ -52,6 +60,7 @@ Public Class EpisodeTests
             Assert.Equal("ep3.mp3|True|True|False", Selected(app, 0))
 
             app.Click(app.Main.MenuCkDl)
+            host.Chunked = True
             clicked = app.Click(app.Main.MenuItemAllDownload)
             app.Answer()
             Assert.Equal("完了しました。", app.Answer())

@@ -72,6 +72,8 @@ Public Class FeedTests
     Public Sub DeleteChannelMovesHigherChannelsDown()
         Using host As New Host(), app As New App()
             app.Subscribe(host, "ch1.xml A", "ch2.xml A", "ch1.xml D")
+            ' The fourth was added and never checked: it has no 04.xml.
+            File.AppendAllText(Path.Combine(app.Data, "list.txt"), host.Url & "ch2.xml A" & vbLf)
             app.Start()
             app.Answer()
             app.Put("03/ep1.mp3", "third")
@@ -79,11 +81,29 @@ Public Class FeedTests
             Dim menu As IAsyncResult = app.Click(app.Main.MenuChDelete)
             Assert.Equal("""02:Sample Radio""を削除します。" & vbCrLf & "よろしいですか？", app.Answer("OK"))
             app.Wait(menu)
-            Assert.Equal(New String() {host.Url & "ch1.xml A", host.Url & "ch1.xml D"}, File.ReadAllLines(Path.Combine(app.Data, "list.txt")))
+            Assert.Equal(New String() {host.Url & "ch1.xml A", host.Url & "ch1.xml D", host.Url & "ch2.xml A"}, File.ReadAllLines(Path.Combine(app.Data, "list.txt")))
             Assert.Equal(File.ReadAllText(Path.Combine(host.Dir, "ch1.xml")), File.ReadAllText(Path.Combine(app.Data, "02.xml")))
             Assert.Equal("third", File.ReadAllText(Path.Combine(app.Data, "02", "ep1.mp3")))
-            Assert.False(File.Exists(Path.Combine(app.Data, "03.xml")) OrElse Directory.Exists(Path.Combine(app.Data, "03")))
-            Assert.Equal(New String() {"01:サンプル放送局", "02:サンプル放送局"}, app.Items(app.Main.listFeedName))
+            Assert.False(File.Exists(Path.Combine(app.Data, "03.xml")) OrElse Directory.Exists(Path.Combine(app.Data, "04")))
+            Assert.Equal(New String() {"01:サンプル放送局", "02:サンプル放送局", "03:RSS Read Error"}, app.Items(app.Main.listFeedName))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LongFeedListsEveryItemWhateverItsScheme()
+        Using app As New App("PATH {data}" & vbLf & "DKBN False")
+            app.Put("list.txt", "http://127.0.0.1:1/long.xml D" & vbLf)
+            Dim feed As String = "<rss><channel><title>Long</title>" & vbLf
+            For i As Integer = 1 To 101
+                feed &= "<item>" & vbLf & "<title>" & i & "</title>" & vbLf & "<enclosure url=""" & If(i = 1, "https", "http") & "://127.0.0.1:1/" & i & ".mp3"" length=""1""/>" & vbLf & "</item>" & vbLf
+            Next
+            app.Put("01.xml", feed & "</channel></rss>")
+            app.Start()
+            app.Answer()
+            Dim items As String() = app.Items(app.Main.listItem)
+            Assert.Equal(101, items.Length)
+            Assert.Equal("01:http://127.0.0.1:1/101.mp3", items(0))
+            Assert.Equal("01:https://127.0.0.1:1/1.mp3", items(100))
         End Using
     End Sub
 
@@ -110,7 +130,13 @@ Public Class FeedTests
             app.Answer()
             Dim menu As IAsyncResult = app.Click(app.Main.MenuChAdd)
             Dim dialog As frmAddCh = App.WaitFor(Of frmAddCh)()
-            app.Ui(Sub() dialog.txtFeedUrl.Text = "http://127.0.0.1:8000/ch1.xml")
+            ' An empty clipboard leaves the field as it is.
+            app.Ui(Sub()
+                       Clipboard.Clear()
+                       dialog.txtFeedUrl.Text = "http://127.0.0.1:8000/ch1.xml"
+                   End Sub)
+            app.Wait(app.Click(dialog.menuPaste))
+            Assert.Equal("http://127.0.0.1:8000/ch1.xml", app.Ui(Function() dialog.txtFeedUrl.Text))
             app.Wait(app.Click(dialog.menuCopy))
             app.Ui(Sub() dialog.txtFeedUrl.Text = "")
             app.Wait(app.Click(dialog.menuPaste))

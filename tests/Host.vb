@@ -3,7 +3,8 @@ Imports System.Net.Sockets
 Imports System.Threading
 
 ' Serves a copy of stubs/host on a loopback port of the test's own, its feeds pointed at that
-' port; a path in Redirects answers 302 to another path, as some podcast hosts do.
+' port; a path in Redirects answers 302 to another path, as some podcast hosts do, and with
+' Chunked set files go chunked, without their length.
 Public NotInheritable Class Host
     Implements IDisposable
 
@@ -11,6 +12,7 @@ Public NotInheritable Class Host
     Public ReadOnly Url As String
     Public ReadOnly Redirects As New Dictionary(Of String, String)
     Public ReadOnly Fetched As New List(Of String)
+    Public Chunked As Boolean
     Private ReadOnly listener As New HttpListener()
 
     Public Sub New()
@@ -48,7 +50,7 @@ Public NotInheritable Class Host
                 context.Response.Redirect(Url & Redirects(asked).TrimStart("/"c))
             ElseIf IO.File.Exists(file) Then
                 Dim body As Byte() = IO.File.ReadAllBytes(file)
-                context.Response.ContentLength64 = body.Length
+                If Not Chunked Then context.Response.ContentLength64 = body.Length
                 context.Response.OutputStream.Write(body, 0, body.Length)
             Else
                 context.Response.StatusCode = 404
