@@ -401,8 +401,9 @@ Public Class frmMain
         Catch ex As Exception
             MessageBox.Show(ex.Message, AppTitle)
             ' In sync mode a file that is already here is kept, as above, when its request fails.
-            DlFile = FilePath & Split(DlItem, ":")(0) & "\" & DlURL.Substring(InStrRev(DlURL, "/"))
-            If tmpKbn = True And File.Exists(DlFile) And IsInFolder(FilePath & Split(DlItem, ":")(0), DlFile) Then
+            Dim ChFolder As String = FilePath & Split(DlItem, ":")(0)
+            DlFile = ChFolder & "\" & DlURL.Substring(InStrRev(DlURL, "/"))
+            If tmpKbn = True And File.Exists(DlFile) And IsInFolder(ChFolder, DlFile) Then
                 If File.Exists(DlFile & ".tmp") = True Then File.Delete(DlFile & ".tmp")
                 File.Move(DlFile, DlFile & ".tmp")
             End If
