@@ -77,7 +77,7 @@ Public Class frmConf
 
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDown.Click
+    Private Sub btnDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDown.Click
         Dim idx As Integer
         Dim Tmp As String
         idx = ListBox1.SelectedIndex
@@ -90,7 +90,7 @@ Public Class frmConf
         SetFolder(Tmp)
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUp.Click
+    Private Sub btnUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUp.Click
         Dim idx As Integer
         Dim Tmp As String
         Dim PathID() As String
@@ -151,7 +151,7 @@ Public Class frmConf
         End Try
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
+    Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
         Dim Tmp As String
         Tmp = InputBox(MSG(29))
         ' Cancel gives an empty name, and nothing is made.
@@ -201,7 +201,7 @@ Public Class frmConf
         End If
     End Sub
 
-    Private Sub Label1_ParentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblFilePath.ParentChanged
+    Private Sub lblFilePath_ParentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblFilePath.ParentChanged
 
     End Sub
 End Class

@@ -17,7 +17,7 @@ Public Class frmMain
 
     Declare Function InternetGetConnectedState Lib "wininet.dll" (ByRef lpdwFlags As Integer, ByVal dwReserved As Integer) As Boolean
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim DirPath As String = ""
 
         AppPath = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
@@ -709,7 +709,7 @@ Public Class frmMain
         End Using
     End Sub
 
-    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuConfig.Click
+    Private Sub MenuConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuConfig.Click
         Dim form2 As New frmConf()
         Dim tmpStr As String = FilePath
         form2.ShowDialog()
@@ -947,7 +947,7 @@ Public Class frmMain
     Private Sub lblComment_ParentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblComment.ParentChanged
     End Sub
 
-    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuAbout.Click
+    Private Sub MenuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuAbout.Click
         Dim form2 As New frmAbout()
         form2.ShowDialog()
     End Sub
