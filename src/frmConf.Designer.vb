@@ -23,10 +23,10 @@ Partial Class frmConf
         Me.mainMenu1 = New System.Windows.Forms.MainMenu
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog
         Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog
-        Me.ListBox1 = New System.Windows.Forms.ListBox
+        Me.listFolderName = New System.Windows.Forms.ListBox
         Me.btnUp = New System.Windows.Forms.Button
         Me.btnDown = New System.Windows.Forms.Button
-        Me.ListBox2 = New System.Windows.Forms.ListBox
+        Me.listFolder = New System.Windows.Forms.ListBox
         Me.lblFilePath = New System.Windows.Forms.Label
         Me.btnNew = New System.Windows.Forms.Button
         Me.lblSaveData = New System.Windows.Forms.Label
@@ -38,15 +38,15 @@ Partial Class frmConf
         '
         Me.OpenFileDialog1.FileName = "OpenFileDialog1"
         '
-        'ListBox1
+        'listFolderName
         '
-        Me.ListBox1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.listFolderName.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ListBox1.Location = New System.Drawing.Point(3, 40)
-        Me.ListBox1.Name = "ListBox1"
-        Me.ListBox1.Size = New System.Drawing.Size(234, 170)
-        Me.ListBox1.TabIndex = 0
+        Me.listFolderName.Location = New System.Drawing.Point(3, 40)
+        Me.listFolderName.Name = "listFolderName"
+        Me.listFolderName.Size = New System.Drawing.Size(234, 170)
+        Me.listFolderName.TabIndex = 0
         '
         'btnUp
         '
@@ -66,13 +66,13 @@ Partial Class frmConf
         Me.btnDown.TabIndex = 2
         Me.btnDown.Text = "Down"
         '
-        'ListBox2
+        'listFolder
         '
-        Me.ListBox2.Location = New System.Drawing.Point(116, 59)
-        Me.ListBox2.Name = "ListBox2"
-        Me.ListBox2.Size = New System.Drawing.Size(100, 44)
-        Me.ListBox2.TabIndex = 3
-        Me.ListBox2.Visible = False
+        Me.listFolder.Location = New System.Drawing.Point(116, 59)
+        Me.listFolder.Name = "listFolder"
+        Me.listFolder.Size = New System.Drawing.Size(100, 44)
+        Me.listFolder.TabIndex = 3
+        Me.listFolder.Visible = False
         '
         'lblFilePath
         '
@@ -130,10 +130,10 @@ Partial Class frmConf
         Me.Controls.Add(Me.lblSaveData)
         Me.Controls.Add(Me.btnNew)
         Me.Controls.Add(Me.lblFilePath)
-        Me.Controls.Add(Me.ListBox2)
+        Me.Controls.Add(Me.listFolder)
         Me.Controls.Add(Me.btnDown)
         Me.Controls.Add(Me.btnUp)
-        Me.Controls.Add(Me.ListBox1)
+        Me.Controls.Add(Me.listFolderName)
         Me.Menu = Me.mainMenu1
         Me.Name = "frmConf"
         Me.Text = "frmConf"
@@ -142,10 +142,10 @@ Partial Class frmConf
     End Sub
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
-    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
+    Friend WithEvents listFolderName As System.Windows.Forms.ListBox
     Friend WithEvents btnUp As System.Windows.Forms.Button
     Friend WithEvents btnDown As System.Windows.Forms.Button
-    Friend WithEvents ListBox2 As System.Windows.Forms.ListBox
+    Friend WithEvents listFolder As System.Windows.Forms.ListBox
     Friend WithEvents lblFilePath As System.Windows.Forms.Label
     Friend WithEvents btnNew As System.Windows.Forms.Button
     Friend WithEvents lblSaveData As System.Windows.Forms.Label

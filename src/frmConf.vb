@@ -73,20 +73,20 @@ Public Class frmConf
         End If
     End Sub
 
-    Private Sub ListBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListBox1.KeyPress
+    Private Sub listFolderName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles listFolderName.KeyPress
 
     End Sub
 
     Private Sub btnDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDown.Click
         Dim idx As Integer
         Dim Tmp As String
-        idx = ListBox1.SelectedIndex
+        idx = listFolderName.SelectedIndex
         If idx < 0 Then
             Exit Sub
         End If
-        ' ListBox2 is hidden and holds the full path at the same index as the name shown in
-        ' ListBox1.
-        Tmp = CType(ListBox2.Items.Item(idx), String)
+        ' listFolder is hidden and holds the full path at the same index as the name shown in
+        ' listFolderName.
+        Tmp = CType(listFolder.Items.Item(idx), String)
         SetFolder(Tmp)
     End Sub
 
@@ -121,15 +121,15 @@ Public Class frmConf
         Dim idx As Integer
         Try
             Tmp = Directory.GetDirectories(FolderPath)
-            ListBox1.Items.Clear()
-            ListBox2.Items.Clear()
+            listFolderName.Items.Clear()
+            listFolder.Items.Clear()
             For idx = 0 To UBound(Tmp)
                 ' Mono joins each entry to the folder with "/", after the folder's own trailing "\"
                 ' if it has one; the "\" form alone keeps the names and Up right.
                 Tmp(idx) = Replace(Replace(Tmp(idx), "\/", "\"), "/", "\")
                 Dim s As String() = Split(Tmp(idx), "\")
-                ListBox1.Items.Add(s(UBound(s)))
-                ListBox2.Items.Add(Tmp(idx))
+                listFolderName.Items.Add(s(UBound(s)))
+                listFolder.Items.Add(Tmp(idx))
             Next
         Catch ex As Exception
             MessageBox.Show(ex.Message, AppTitle)
@@ -137,13 +137,13 @@ Public Class frmConf
             FolderPath = "\"
             Try
                 Tmp = Directory.GetDirectories(FolderPath)
-                ListBox1.Items.Clear()
-                ListBox2.Items.Clear()
+                listFolderName.Items.Clear()
+                listFolder.Items.Clear()
                 For idx = 0 To UBound(Tmp)
                     Tmp(idx) = Replace(Replace(Tmp(idx), "\/", "\"), "/", "\")
                     Dim s As String() = Split(Tmp(idx), "\")
-                    ListBox1.Items.Add(s(UBound(s)))
-                    ListBox2.Items.Add(Tmp(idx))
+                    listFolderName.Items.Add(s(UBound(s)))
+                    listFolder.Items.Add(Tmp(idx))
                 Next
             Catch ex2 As Exception
                 MessageBox.Show(ex2.Message, AppTitle)
@@ -164,8 +164,8 @@ Public Class frmConf
             Exit Sub
         End Try
         ' Both lists get the new entry so their indexes stay aligned.
-        ListBox1.Items.Add(Tmp)
-        ListBox2.Items.Add(lblFilePath.Text.TrimEnd("\"c) & "\" & Tmp)
+        listFolderName.Items.Add(Tmp)
+        listFolder.Items.Add(lblFilePath.Text.TrimEnd("\"c) & "\" & Tmp)
     End Sub
 
     Private Sub btnFree_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFree.Click

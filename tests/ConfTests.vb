@@ -1,11 +1,11 @@
 Public Class ConfTests
     Private Shared Function Shown(app As App, conf As frmConf) As String
-        Return app.Ui(Function() conf.lblFilePath.Text & "|" & String.Join(",", conf.ListBox1.Items.Cast(Of String)().OrderBy(Function(n) n)))
+        Return app.Ui(Function() conf.lblFilePath.Text & "|" & String.Join(",", conf.listFolderName.Items.Cast(Of String)().OrderBy(Function(n) n)))
     End Function
 
     Private Shared Sub Down(app As App, conf As frmConf, name As String)
         app.Ui(Sub()
-                   conf.ListBox1.SelectedItem = name
+                   conf.listFolderName.SelectedItem = name
                    conf.btnDown.PerformClick()
                End Sub)
     End Sub
