@@ -84,21 +84,21 @@ Module Module1
         Dim channelTitle As String = ""
         Dim fileName As String = FilePath & SetZero(channel) & ".xml"
         Dim result As String
-        Dim staus As Boolean
+        Dim inChannel As Boolean
 
         Try
             Using sr As StreamReader = New StreamReader(fileName, System.Text.Encoding.GetEncoding("UTF-8"))
             While sr.Peek() > -1
                 result = sr.ReadLine()
                 If InStr(LCase(result), "<channel>") Then
-                    staus = True
+                    inChannel = True
                 End If
                 If InStr(LCase(result), "<item>") Then
-                    staus = False
+                    inChannel = False
                 End If
                 ' Only titles between <channel> and the first <item> are used, and the last one
                 ' there wins. The title must open and close on the same line.
-                If staus = True Then
+                If inChannel = True Then
                     If InStr(LCase(result), "<title>") Then
                         ' InStr is 1-based, so position + 6 is the zero-based index just past the
                         ' 7-character "<title>".

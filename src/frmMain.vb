@@ -166,11 +166,12 @@ Public Class frmMain
 
     Private Sub GetItems(ByVal CHANNEL As Integer, ByVal AscSort As Boolean)
         Dim loop1, loop2, loop3 As Integer
-        Dim IsOK As Integer
+        Dim ItemCount As Integer
         Dim IsMulti As Boolean
         Dim FileName As String
         ' ST is indexed as (item number from 1, 0 = title / 1 = enclosure URL, enclosure slot
-        ' 0..100); item 0 is never filled because IsOK is incremented before any data is stored.
+        ' 0..100); item 0 is never filled because ItemCount is incremented before any data is
+        ' stored.
         Dim ST(100, 2, 100) As String
 
         'XML読み込み・解析
@@ -186,21 +187,21 @@ Public Class frmMain
 
                 'ITEM取得
                 If InStr(LCase(strsrc), "<item>") Then
-                    IsOK = IsOK + 1
+                    ItemCount = ItemCount + 1
                     loop1 = 0
                     ' A feed with more items than ST holds gets a larger copy; only the first
                     ' bound grows, so every element keeps its place.
-                    If IsOK > ST.GetUpperBound(0) Then
-                        Dim Grown(IsOK * 2, 2, 100) As String
+                    If ItemCount > ST.GetUpperBound(0) Then
+                        Dim Grown(ItemCount * 2, 2, 100) As String
                         Array.Copy(ST, Grown, ST.Length)
                         ST = Grown
                     End If
                     ' When MenuCkDl is checked and the order is ascending, reading stops at the
                     ' second <item>, so only the first item in the file is collected.
-                    If MenuCkDl.Checked = True And IsOK > 1 And AscSort = True Then Exit Do
+                    If MenuCkDl.Checked = True And ItemCount > 1 And AscSort = True Then Exit Do
                 End If
 
-                If IsOK > 0 Then
+                If ItemCount > 0 Then
                     'TITLE取得
                     If InStr(LCase(strsrc), "<title>") Then
                         ' InStr is 1-based, so InStr + 6 is the 0-based index just after
@@ -212,7 +213,7 @@ Public Class frmMain
                         ' The title is stored under the current enclosure slot, but display reads
                         ' slot 0, so only a title that comes before the item's first enclosure is
                         ' shown.
-                        ST(IsOK, 0, loop1) = StrBuf2
+                        ST(ItemCount, 0, loop1) = StrBuf2
                     End If
 
                     'ENCLOSURE取得
@@ -225,7 +226,7 @@ Public Class frmMain
                                 ' https:, in any case) is kept, so an attribute prefix such as url= is
                                 ' dropped.
                                 StrBuf2 = StrBuf2.Substring(InStr(LCase(StrBuf2), "http") - 1, StrBuf2.Length - InStr(LCase(StrBuf2), "http") + 1)
-                                ST(IsOK, 1, loop1) = StrBuf2
+                                ST(ItemCount, 1, loop1) = StrBuf2
                                 loop1 = loop1 + 1
                             End If
                         Next
@@ -238,28 +239,28 @@ Public Class frmMain
         End Try
 
         'ITEM名の表示
-        If IsOK < 1 Then Exit Sub
+        If ItemCount < 1 Then Exit Sub
 
-        ' IsOK is reused as the loop step. Ascending runs 1 to IsOK, which is file order.
-        ' Descending with MenuCkDl unchecked runs IsOK down to 1, which is reverse order.
-        ' Descending with MenuCkDl checked shows only the last item.
+        ' ItemCount is reused as the loop step. Ascending runs 1 to ItemCount, which is file
+        ' order. Descending with MenuCkDl unchecked runs ItemCount down to 1, which is reverse
+        ' order. Descending with MenuCkDl checked shows only the last item.
         If AscSort = True Then
             loop2 = 1
-            loop1 = IsOK
-            IsOK = 1
+            loop1 = ItemCount
+            ItemCount = 1
         Else
             If AscSort = False And MenuCkDl.Checked = False Then
-                loop2 = IsOK
+                loop2 = ItemCount
                 loop1 = 1
-                IsOK = -1
+                ItemCount = -1
             Else
-                loop2 = IsOK
-                loop1 = IsOK
-                IsOK = 1
+                loop2 = ItemCount
+                loop1 = ItemCount
+                ItemCount = 1
             End If
         End If
 
-        For loop3 = loop2 To loop1 Step IsOK
+        For loop3 = loop2 To loop1 Step ItemCount
             ' A second enclosure marks the item as multi-part, so each entry gets a "(n)" suffix,
             ' for example "003:Title(2)".
             If ST(loop3, 1, 1) <> "" Then
@@ -429,17 +430,17 @@ Public Class frmMain
     ''' kept or fetched in this run survive.
     ''' </summary>
     Private Sub FixItems(ByVal channel As Integer)
-        Dim errplace As Integer
+        Dim loop1 As Integer
 
         Dim dlFiles() As String = Directory.GetFiles(FilePath & SetZero(channel))
-        For errplace = 0 To dlFiles.GetUpperBound(0)
-            If dlFiles(errplace).Substring(dlFiles(errplace).Length - 3, 3) <> "tmp" Then
-                File.Delete(dlFiles(errplace))
+        For loop1 = 0 To dlFiles.GetUpperBound(0)
+            If dlFiles(loop1).Substring(dlFiles(loop1).Length - 3, 3) <> "tmp" Then
+                File.Delete(dlFiles(loop1))
             Else
-                If File.Exists(dlFiles(errplace).Substring(0, dlFiles(errplace).Length - 4)) Then
-                    File.Delete(dlFiles(errplace).Substring(0, dlFiles(errplace).Length - 4))
+                If File.Exists(dlFiles(loop1).Substring(0, dlFiles(loop1).Length - 4)) Then
+                    File.Delete(dlFiles(loop1).Substring(0, dlFiles(loop1).Length - 4))
                 End If
-                File.Move(dlFiles(errplace), dlFiles(errplace).Substring(0, dlFiles(errplace).Length - 4))
+                File.Move(dlFiles(loop1), dlFiles(loop1).Substring(0, dlFiles(loop1).Length - 4))
             End If
         Next
     End Sub
@@ -479,7 +480,7 @@ Public Class frmMain
     End Sub
 
     Private Sub listFeedName_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles listFeedName.SelectedIndexChanged
-        Dim access As Integer
+        Dim loop1 As Integer
         Dim tmpInteger As Integer
 
         tmpInteger = listFeedName.SelectedIndex
@@ -509,10 +510,10 @@ Public Class frmMain
             ' The episode is matched on the text before the first colon of the channel entry,
             ' since episode labels start with their channel prefix.
             StrTmp2 = Split(listFeedName.Items.Item(tmpInteger), ":")
-            For access = 0 To (listItemName.Items.Count - 1)
-                strTmp = listItemName.Items.Item(access)
+            For loop1 = 0 To (listItemName.Items.Count - 1)
+                strTmp = listItemName.Items.Item(loop1)
                 If strTmp.Substring(0, StrTmp2(0).Length) = StrTmp2(0) Then
-                    listItemName.SelectedIndex = access
+                    listItemName.SelectedIndex = loop1
                     listItemName.Focus()
                     Exit For
                 End If
@@ -598,7 +599,7 @@ Public Class frmMain
         Dim tmpMsgyn As DialogResult
         Dim SrcPath As String
         Dim ToPath As String
-        Dim access As Integer
+        Dim chNo As Integer
 
         Dim sel As Integer = listFeedName.SelectedIndex
         Dim No As Integer = sel + 1
@@ -626,14 +627,14 @@ Public Class frmMain
             ' Example: with 5 channels, deleting 2 leaves 4 and moves 3..5 to 2..4. Deleting the
             ' last channel moves nothing.
             If No <= listFeed.Items.Count Then
-                For access = No + 1 To listFeed.Items.Count + 1
-                    SrcPath = FilePath & SetZero(access) & ".xml"
-                    ToPath = FilePath & SetZero(access - 1) & ".xml"
+                For chNo = No + 1 To listFeed.Items.Count + 1
+                    SrcPath = FilePath & SetZero(chNo) & ".xml"
+                    ToPath = FilePath & SetZero(chNo - 1) & ".xml"
                     ' A channel added without a check has no .xml to move.
                     If File.Exists(SrcPath) Then File.Move(SrcPath, ToPath)
 
                     Try
-                        Directory.Move(FilePath & SetZero(access), FilePath & SetZero(access - 1))
+                        Directory.Move(FilePath & SetZero(chNo), FilePath & SetZero(chNo - 1))
                     Catch ex1 As Exception
                     End Try
                 Next
@@ -844,17 +845,17 @@ Public Class frmMain
             Exit Sub
         End If
 
-        Dim access As Integer
-        access = listItemName.SelectedIndex
+        Dim SelItem As Integer
+        SelItem = listItemName.SelectedIndex
 
-        If access < 0 Then Exit Sub
+        If SelItem < 0 Then Exit Sub
 
         Dim tmpSt As String
         Dim getFile As String
         Dim tmpChar() As String
         Dim ChTmp() As String
 
-        tmpSt = listItem.Items.Item(access)
+        tmpSt = listItem.Items.Item(SelItem)
         ChTmp = Split(tmpSt, "/")
         ' The channel prefix is the text before the first colon, and the file name is the last "/"
         ' segment of the URL, as in the download.
