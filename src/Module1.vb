@@ -39,7 +39,7 @@ Module Module1
         End Try
     End Sub
 
-    Public Function SetZero(ByVal channel As Integer)
+    Public Function SetZero(ByVal channel As Integer) As String
         ' Pads one digit to two characters, as 5 to "05"; two digits give three characters, as 12
         ' to "012".
         Dim buf As String = "0" + Trim(Str(channel))
@@ -80,7 +80,7 @@ Module Module1
         End Try
     End Sub
 
-    Public Function GetChannelTitle(ByVal channel As Integer)
+    Public Function GetChannelTitle(ByVal channel As Integer) As String
         Dim channelTitle As String = ""
         Dim fileName As String = FilePath & SetZero(channel) & ".xml"
         Dim result As String

@@ -44,7 +44,7 @@ Public Class frmAddCh
 
     Private Sub btnCheck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCheck.Click
         If CheckTCP() = False Then
-            Dim res As DialogResult = MessageBox.Show(MSG(15), AppTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            MessageBox.Show(MSG(15), AppTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             Exit Sub
         End If
 
@@ -64,7 +64,7 @@ Public Class frmAddCh
 
         GetXML(chNo, txtFeedUrl.Text)
 
-        Dim chTitle As String = CStr(GetChannelTitle(chNo))
+        Dim chTitle As String = GetChannelTitle(chNo)
         chTitle = Microsoft.VisualBasic.Right(chTitle, chTitle.Length - 3)
         lblChTitle.Text = chTitle
 

@@ -18,8 +18,6 @@ Public Class frmMain
     Declare Function InternetGetConnectedState Lib "wininet.dll" (ByRef lpdwFlags As Integer, ByVal dwReserved As Integer) As Boolean
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim DirPath As String = ""
-
         AppPath = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
         Call GetIni()
         Call GetMsg()
@@ -77,7 +75,6 @@ Public Class frmMain
     Private Sub UpdateLists()
         Dim loop1 As Integer
         Dim achannelxml As String
-        Dim channeltitle As Object
 
         If listFeed.Items.Count = 0 Then Exit Sub
 
@@ -100,8 +97,7 @@ Public Class frmMain
             Call GetXML(loop1 + 1, achannelxml)
 
             'TITLE取得・表示
-            channeltitle = GetChannelTitle(loop1 + 1)
-            listFeedName.Items.Add(channeltitle)
+            listFeedName.Items.Add(GetChannelTitle(loop1 + 1))
 
             'ITEM取得・表示
             Call GetItems(loop1 + 1, GetItemSortType(listFeed.Items.Item(loop1)))
